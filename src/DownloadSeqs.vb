@@ -35,6 +35,8 @@ Public Class DownloadSeqs
         tmpKeyValue = subKey.GetValue("FileName")
         If tmpKeyValue <> Nothing Then
             FileName.Text = tmpKeyValue.ToString
+            'Under Mono FileName_TextChanged closing its handle to the key also ends this one
+            subKey = RegKey.CreateSubKey("software\DownloadSeqs")
         End If
 
         For Each sPort As String In My.Computer.Ports.SerialPortNames
