@@ -101,9 +101,7 @@ Public Class DownloadSeqs
         Dim RegKey As RegistryKey = Registry.CurrentUser
         Dim subKey As RegistryKey = RegKey.CreateSubKey("software\DownloadSeqs")
         'Save the file name
-        If ComLB.SelectedIndex >= 0 Then
-            subKey.SetValue("FileName", FileName.Text)
-        End If
+        subKey.SetValue("FileName", FileName.Text)
         subKey.Close()
         RegKey.Close()
     End Sub

@@ -38,6 +38,7 @@ Public Class SequenceFileTests
     Sub BrowsePutsChosenFileInBoxAndRegistry()
         Dim sFile = WriteEEP("browse.eep", SEQ_TWO_SERVOS)
         Dim f = OpenMain()
+        f.ComLB.SelectedIndex = -1 'the file is remembered with no port chosen too
         WhenDialogOpens(Sub()
                             'Type the name into the dialog's file name box and press Open.
                             Dim dlg = Application.OpenForms(Application.OpenForms.Count - 1)
