@@ -40,9 +40,9 @@ Public Class ChangePins
         Try
             If (Me.LBPins.Items.Count > 0) Then
                 outstr = Me.LBPins.Items.Item(0).ToString
-                ' A non-numeric item, a value outside 0-255 or more items than slots throws, and
-                ' every slot falls back to FF. The registry string then holds items only up to the
-                ' failing one.
+                ' A non-numeric item, a value outside 0-255 or more items than slots throws: every
+                ' slot falls back to FF, the error is shown and the dialog stays open with the saved
+                ' list unchanged.
                 g_abPinOrder(0) = CByte(Integer.Parse(Me.LBPins.Items.Item(0).ToString, System.Globalization.NumberStyles.Integer))
                 For index = 1 To Me.LBPins.Items.Count - 1
                     outstr = outstr & "," & Me.LBPins.Items.Item(index).ToString
@@ -54,6 +54,9 @@ Public Class ChangePins
             For index = 0 To 31
                 Me.g_abPinOrder(index) = &HFF
             Next index
+            key.Close()
+            MsgBox("Error in Pin list:" + ex.Message)
+            Exit Sub
         End Try
 
         key.SetValue("ChangePinOrder", outstr)

@@ -62,6 +62,8 @@ Public Class DownloadSeqs
                 ComLB.SelectedIndex = ComLB.Items.Count - 1
             End If
         End If
+        subKey.Close()
+        RegKey.Close()
 
         If ComLB.SelectedIndex <> -1 Then
             Try
@@ -111,8 +113,9 @@ Public Class DownloadSeqs
         OpenFileDialog1.Filter = "EEProm File (*.eep)|*.EEP|PEP CSV files (*.csv)|*.CSV|All Files (*.*)|*.*"
         OpenFileDialog1.FilterIndex = 1
         OpenFileDialog1.DefaultExt = "EEP"
-        OpenFileDialog1.ShowDialog()
-        FileName.Text = OpenFileDialog1.FileName
+        If OpenFileDialog1.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            FileName.Text = OpenFileDialog1.FileName
+        End If
     End Sub
 
     Private Sub Download_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Download.Click
@@ -142,6 +145,7 @@ Public Class DownloadSeqs
                 Using MyPort As SerialPort = My.Computer.Ports.OpenSerialPort(ComLB.Items(ComLB.SelectedIndex), 38400, Parity.None)
                     MyPort.NewLine = vbCr
                     MyPort.Handshake = Handshake.None
+                    MyPort.ReadTimeout = 5000 'give 5 seconds timeout on reading data
                     MyPort.BaseStream.Flush()
                     LBTerminal.Items.Add("Start Download")
 
@@ -385,7 +389,7 @@ Public Class DownloadSeqs
 
             'Read in the pin values shift by 2 for extra information at start.
             For iIndex = 0 To bTotalPins - 1
-                Dim sngPW As Single = Single.Parse(Replace(sParts(iIndex + 3), ",", "."))
+                Dim sngPW As Single = Single.Parse(Replace(sParts(iIndex + 3), ",", "."), System.Globalization.CultureInfo.InvariantCulture)
                 wPulseWidth = (1500 + (sngPW * 166.6) / 16)
                 g_abMem(wCurSeqStart) = wPulseWidth >> 8
                 g_abMem(wCurSeqStart + 1) = wPulseWidth And 255
@@ -454,7 +458,7 @@ Public Class DownloadSeqs
         'Attempt to open the file:
         Dim sFileName As String = FileName.Text
         Dim lvItem As ListViewItem
-        Dim fileEEP As StreamReader
+        Dim fileEEP As StreamReader = Nothing
         Try
             Dim bServoCnt As Byte
             Dim wStepCnt As Integer
@@ -511,6 +515,7 @@ Public Class DownloadSeqs
             End If
 
         Catch ex As Exception
+            If fileEEP IsNot Nothing Then fileEEP.Close()
             LBTerminal.Items.Add("Error in Loading Sequences:" + ex.Message)
         End Try
         LVSeqHeaders.EndUpdate()
@@ -576,7 +581,8 @@ Public Class DownloadSeqs
                 LVSeqDetails.EndUpdate()
             End If
         Catch
-
+            g_iSelSeq = -1
+            LVSeqDetails.EndUpdate()
         End Try
 
     End Sub
@@ -623,6 +629,7 @@ Public Class DownloadSeqs
                 g_iSelSeq = -1
                 'In case the current seq number did not changeforce net
                 LVSeqHeaders.Items(0).Selected = True
+                LVSeqHeaders_SelectedIndexChanged(LVSeqHeaders, EventArgs.Empty)
             End If
         End If
     End Sub
@@ -659,10 +666,10 @@ Public Class DownloadSeqs
     End Sub
 
     Private Sub BTTerminal_Click(ByVal sender As Object, ByVal e As EventArgs) Handles BTTerminal.Click
-        g_sCommPort = ComLB.Items(ComLB.SelectedIndex)
         If (BTTerminal.Text = "Connect") Then
             'Start the watch thread
             Try
+                g_sCommPort = ComLB.Items(ComLB.SelectedIndex)
                 BTTerminal.Text = "Disconnect"
                 Download.Enabled = False
                 CommThread.RunWorkerAsync()
@@ -711,8 +718,8 @@ Public Class DownloadSeqs
                 MyPort.ReadTimeout = 200
                 While (CommThread.CancellationPending = False)
                     If (g_fSendString) Then
-                        MyPort.WriteLine(g_sUserInput)
                         g_fSendString = False
+                        MyPort.WriteLine(g_sUserInput)
                     End If
 
                     If MyPort.BytesToRead > 0 Then
@@ -728,7 +735,8 @@ Public Class DownloadSeqs
                 End While
             End Using
 
-        Catch
+        Catch ex As Exception
+            AddLineToLBTerminal("Error in Terminal:" + ex.Message)
         End Try
         CommThread.ReportProgress(99)
     End Sub

@@ -74,8 +74,31 @@ Public Class BoardTests
     End Sub
 
     <Fact>
+    Sub DownloadStopsWhenNoBoardAnswers()
+        'A port with nothing on its far end, as when the board is off.
+        Using socat = Process.Start("socat", "pty,raw,echo=0,link=/dev/ttyUSB8 pty,raw,echo=0")
+            WaitUntil(Function() File.Exists("/dev/ttyUSB8"))
+            Dim f = OpenMain()
+            f.ComLB.SelectedItem = "/dev/ttyUSB8"
+            ReadFile(f, WriteCSV())
+            'Should the read wait for ever, taking the port away ends it.
+            Threading.Tasks.Task.Delay(15000).ContinueWith(Sub(t) socat.Kill())
+            f.Download.PerformClick()
+            If Not socat.HasExited Then socat.Kill()
+            File.Delete("/dev/ttyUSB8")
+            Assert.Equal({"Start Download", "Error in Download:The operation has timed out."}, Log(f).Skip(4))
+            f.Close()
+        End Using
+    End Sub
+
+    <Fact>
     Sub TerminalSendsLinesAndShowsAnswers()
-        Dim f = OpenOnBoard()
+        Dim f = OpenMain()
+        'With no port chosen Connect does nothing.
+        f.ComLB.SelectedIndex = -1
+        f.BTTerminal.PerformClick()
+        Assert.Equal("Connect", f.BTTerminal.Text)
+        f.ComLB.SelectedItem = m_sPort
         f.BTTerminal.PerformClick()
         WaitUntil(Function() Log(f).Contains("*** Thread Start ***"))
         Assert.Equal("Disconnect", f.BTTerminal.Text)

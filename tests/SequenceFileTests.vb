@@ -66,12 +66,16 @@ Public Class SequenceFileTests
 
     <Fact>
     Sub ReadsCSVFile()
+        'The file's decimal point stays a point where the system writes a comma.
+        Dim ciSystem = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
         Dim f = OpenMain()
         Assert.Equal({"0 6 2 51", "1 6 1 37", "2 6 1 37"}, ReadFile(f, WriteCSV()))
         'Pins from the header, pulse widths 1500 + value * 166.6 / 16, the time field last but one.
         Assert.Equal("Seq Time 10 11 12 13 14 15", Columns(f.LVSeqDetails))
-        Assert.Equal({"0 500 1500 1667 1333 1500 1500 1500", "1 250 1583 1500 1500 1500 1500 1500"}, Rows(f.LVSeqDetails))
+        Assert.Equal({"0 500 1500 1667 1333 1500 1500 1500", "1 250 1587 1500 1500 1500 1500 1500"}, Rows(f.LVSeqDetails))
         f.Close()
+        Threading.Thread.CurrentThread.CurrentCulture = ciSystem
     End Sub
 
     <Fact>
@@ -129,11 +133,29 @@ Public Class SequenceFileTests
     End Sub
 
     <Fact>
-    Sub NonNumericPinChangesNoSequence()
+    Sub NonNumericPinIsShownAndChangesNothing()
         Dim f = OpenMain()
         ReadFile(f, WriteEEP("two.eep", SEQ_TWO_SERVOS, SEQ_THREE_SERVOS))
-        ChangePins(f, "5,x")
-        Assert.All(m_dlgPins.g_abPinOrder.Take(32), Sub(b) Assert.Equal(255, b))
+        Dim sMessage As String = Nothing
+        Dim fStillOpen As Boolean
+        'Update with a bad entry shows the error and keeps the dialog open; the user then cancels.
+        WhenDialogOpens(Sub()
+                            m_dlgPins.PinNum.Text = "5,x"
+                            m_dlgPins.BtnAdd.PerformClick()
+                            WhenDialogOpens(Sub()
+                                                'Mono's message box keeps its text in a field.
+                                                Dim box = Application.OpenForms(Application.OpenForms.Count - 1)
+                                                sMessage = box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)
+                                                box.Close()
+                                            End Sub)
+                            m_dlgPins.OK_Button.PerformClick()
+                            fStillOpen = m_dlgPins.Visible
+                            m_dlgPins.Cancel_Button.PerformClick()
+                        End Sub)
+        f.CPBtn.PerformClick()
+        Assert.Equal("Error in Pin list:Input string was not in a correct format.", sMessage)
+        Assert.True(fStillOpen)
+        Assert.Null(GetRegistry("ChangePinOrder"))
         Assert.Equal(3, Log(f).Count)
         SelectSeq(f, 0)
         Assert.Equal("Seq Time 3 7", Columns(f.LVSeqDetails))
