@@ -688,8 +688,7 @@ Public Class DownloadSeqs
     Delegate Sub SetTextCallback(ByVal [text] As String)
 
     Sub AddItemToLB(ByVal [text] As String)
-        Dim tmp As Integer = LBTerminal.Items.Add(text)
-        LBTerminal.TopIndex = tmp - 1
+        LBTerminal.TopIndex = LBTerminal.Items.Add(text) - 1
     End Sub
 
     Public Sub AddLineToLBTerminal(ByRef S As String)
